@@ -3,8 +3,6 @@ Namespace HeatTransfer
 
     ''' <summary>
     ''' Holds one zone's outline, sizes and usage settings, and writes them out as text blocks.
-    ''' Lista2D is never created in this class, so a caller must assign it before actualizazona,
-    ''' poligonoszona or calculaArea.
     ''' </summary>
     Public Class Zone
         Public Nombre As String
@@ -66,6 +64,22 @@ Namespace HeatTransfer
         Public Power As Double
         Public VeeiObj As Double
         Public VeeiRef As Double
+        ''' <summary>
+        ''' A zone from its first floor: the outline in a list of its own, and the usage settings at
+        ''' the form's defaults (row 1 is the plain residential use).
+        ''' </summary>
+        Public Sub New(ByVal nom As String, ByVal alt As Double, ByVal ori2d As Geometria.Vertex2D, ByVal vert As List(Of Geometria.Vertex2D), ByVal a As Double, ByVal orig As Geometria.Vertex3D)
+            Nombre = nom
+            Lista2D = New List(Of Geometria.Vertex2D)
+            actualizazona(alt, ori2d, vert, a, orig)
+            Area = a
+            bloque = ""
+            ZoneName = ""
+            retranqueo = 1.5
+            multiplicador = 1
+            higro = 3
+            intensidad = 1
+        End Sub
         ''' <summary>
         ''' Replaces the outline with vert shifted by ori2d. For example, origin (10, 5) and vertex
         ''' (2, 3) give (12, 8).
