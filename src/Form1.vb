@@ -510,6 +510,7 @@ Public Class Form1
 
         If _listing.listaplantas.Count > 2 Then
             tsstipo.Text = "Terciario"
+        Else
             tsstipo.Text = "Residencial"
 
         End If

@@ -95,7 +95,7 @@ Public Class Listado
                 Do
                     linea0 = st.ReadLine.Trim
                     linea = linea & linea0
-                Loop Until linea0.EndsWith(") ")
+                Loop Until linea0.EndsWith(";")
 
                 separador = linea.Split(",")
                 If separador(2).Trim.ToLower <> "exterior" Then
@@ -795,7 +795,7 @@ Public Class Listado
 
                 Loop Until linea.EndsWith(";")
 
-                resultado = r.Replace(linea0.Substring(0, 2).Trim, "")
+                resultado = r.Replace(linea0.Substring(2).Trim, "")
                 separador = lineanom.Split(","c)
 
                 newmat = New material
