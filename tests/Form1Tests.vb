@@ -102,7 +102,9 @@ Public Class Form1Tests
         Using New Respuesta(ruta)
             Pulsar(form.Button2)
         End Using
-        Return File.ReadAllText(ruta)
+        Dim texto As String = File.ReadAllText(ruta)
+        File.Delete(ruta)
+        Return texto
     End Function
 
     <Fact>
@@ -171,6 +173,7 @@ Public Class Form1Tests
             Assert.Equal(3, form._listing.listaZonas("'_Zona2").higro)
             Assert.Equal("Terciario", form.tsstipo.Text)
         End Using
+        File.Delete(ruta)
     End Sub
 
     <Fact>
@@ -183,6 +186,7 @@ Public Class Form1Tests
             End Using
             Assert.Equal({4, 3}, {form._listing.listaZonas("'_Zona1").higro, form._listing.listaZonas("'_Zona2").higro})
         End Using
+        File.Delete(ruta)
     End Sub
 
     <Fact>
