@@ -13,7 +13,7 @@ Public Class material
     Public resistencia As Double
     Public Function acadena() As String
         Dim tcad As String = ""
-        tcad = "      " + "<material " + "id=" + Chr(34) + nombreCTE & Chr(34) + ">" + vbCrLf
+        tcad = "      " + "<material " + "id=" + Chr(34) + System.Security.SecurityElement.Escape(nombreCTE) & Chr(34) + ">" + vbCrLf
         If Me.tipomat = tipo.aire Then
             tcad += "            " + "<tipo>" + vbCrLf
             tcad += "                  " + "<material_aire>" + vbCrLf
@@ -31,12 +31,12 @@ Public Class material
             tcad += "                        <conductividad unidades=" + Chr(34) + "W/mK" + Chr(34) + " valor=" + Chr(34) + conductividad.ToString(System.Globalization.CultureInfo.InvariantCulture) + Chr(34) + "/>" + vbCrLf
             tcad += "                        <densidad unidades=" + Chr(34) + "kg/m3" + Chr(34) + " valor=" + Chr(34) + densidad.ToString(System.Globalization.CultureInfo.InvariantCulture) + Chr(34) + "/>" + vbCrLf
             tcad += "                        <calorespec unidades=" + Chr(34) + "J/kgK" + Chr(34) + " valor=" + Chr(34) + calorespec.ToString(System.Globalization.CultureInfo.InvariantCulture) + Chr(34) + "/>" + vbCrLf
+            tcad += "                  " + "</simples>" + vbCrLf
+            tcad += "            " + "</propiedades>" + vbCrLf
         End If
-        tcad += "                  " + "</simples>" + vbCrLf
-        tcad += "            " + "</propiedades>" + vbCrLf
         tcad += "            " + "<descripcion>" + vbCrLf
-        tcad += "                  " + "<catalogo " + "id=" + Chr(34) + nombreCTE + Chr(34) + "/>" + vbCrLf
-        tcad += "                  " + "<fabricante id=" + Chr(34) + nombreCTE.Substring(Math.Max(0, nombreCTE.Length - 32), Math.Min(30, nombreCTE.Length)) + Chr(34) + "/>" + vbCrLf
+        tcad += "                  " + "<catalogo " + "id=" + Chr(34) + System.Security.SecurityElement.Escape(nombreCTE) + Chr(34) + "/>" + vbCrLf
+        tcad += "                  " + "<fabricante id=" + Chr(34) + System.Security.SecurityElement.Escape(nombreCTE.Substring(Math.Max(0, nombreCTE.Length - 30), Math.Min(30, nombreCTE.Length))) + Chr(34) + "/>" + vbCrLf
         tcad += "                  <pais id=" + Chr(34) + "s/i" + Chr(34) + "/>" + vbCrLf
         tcad += "            <foto_ruta/>" + vbCrLf
         tcad += "            " + "</descripcion>" + vbCrLf
@@ -54,7 +54,7 @@ Public Class vidrio
 
 
         Dim tcad As String = ""
-        tcad = "      <vidrio id=" + Chr(34) + nombreCTE + Chr(34) + ">" + vbCrLf
+        tcad = "      <vidrio id=" + Chr(34) + System.Security.SecurityElement.Escape(nombreCTE) + Chr(34) + ">" + vbCrLf
         tcad += "            <tipo>" + vbCrLf
         tcad += "                  <composicion>" + vbCrLf
         tcad += "                        <lista mat1=" + Chr(34) + "1" + Chr(34) + " />" + vbCrLf
@@ -62,7 +62,7 @@ Public Class vidrio
         tcad += "                  </composicion>" + vbCrLf
         tcad += "            </tipo>" + vbCrLf
         tcad += "            <descripcion>" + vbCrLf
-        tcad += "                  <fabricante " + "id=" + Chr(34) + nombreCTE.Substring(Math.Max(0, nombreCTE.Length - 32), Math.Min(30, nombreCTE.Length)) + Chr(34) + "/>" + vbCrLf
+        tcad += "                  <fabricante " + "id=" + Chr(34) + System.Security.SecurityElement.Escape(nombreCTE.Substring(Math.Max(0, nombreCTE.Length - 30), Math.Min(30, nombreCTE.Length))) + Chr(34) + "/>" + vbCrLf
         tcad += "                  <pais id=" + Chr(34) + "s/i" + Chr(34) + "/>" + vbCrLf
         tcad += "                  <foto_ruta />" + vbCrLf
         tcad += "            </descripcion>" + vbCrLf
@@ -85,16 +85,16 @@ Public Class construccion
         Dim cgros As String = ""
 
         For i = 0 To listamat.Count - 2
-            cmat += "<material id=" + Chr(34) + listamat(i) + Chr(34) + "/>" + vbCr + vbLf
+            cmat += "<material id=" + Chr(34) + System.Security.SecurityElement.Escape(listamat(i)) + Chr(34) + "/>" + vbCr + vbLf
         Next
-        cmat += "<material id=" + Chr(34) + listamat(listamat.Count - 1) + Chr(34) + "/>" + vbCr + vbLf
+        cmat += "<material id=" + Chr(34) + System.Security.SecurityElement.Escape(listamat(listamat.Count - 1)) + Chr(34) + "/>" + vbCr + vbLf
 
         For i = 0 To grosores.Count - 2
             cgros += grosores(i).ToString(System.Globalization.CultureInfo.InvariantCulture) + vbCr + vbLf
         Next
         cgros += grosores(grosores.Count - 1).ToString(System.Globalization.CultureInfo.InvariantCulture) + vbCr + vbLf
 
-        Return "<construccion " + "id=" + Chr(34) + NombreCTE + Chr(34) + ">" + vbCr + vbLf + _
+        Return "<construccion " + "id=" + Chr(34) + System.Security.SecurityElement.Escape(NombreCTE) + Chr(34) + ">" + vbCr + vbLf + _
            "     <elemento>" + vbCr + vbLf + _
            "          <materiales>" + vbCr + vbLf + _
            cmat + _

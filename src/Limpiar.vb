@@ -41,6 +41,7 @@ Public Class Limpiar
         cadena = reader.ReadLine.Trim
         Dim anterior As String = cadena
         If Not cadena.Contains("Version,") Then
+            reader.Close()
             Return ""
         End If
         While reader.Peek <> -1

@@ -11,12 +11,12 @@ Friend Module Ayuda
     Friend ReadOnly Modelo As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "modelo.txt")
 
     ''' <summary>
-    ''' The example model read through Listado as procesar1 reads it, at scale 1.
+    ''' A model (the example by default) read through Listado as procesar1 reads it, at scale 1.
     ''' </summary>
-    Friend Function Cargar() As HeatTransfer.Listado
+    Friend Function Cargar(Optional fichero As String = Nothing) As HeatTransfer.Listado
         GlobalValues.DefaultValues.DefaultScale = 1
         Dim listado As New HeatTransfer.Listado
-        Dim limpio As String = Limpiar.comentarios(Modelo)
+        Dim limpio As String = Limpiar.comentarios(If(fichero, Modelo))
         listado.generarCerramientos(limpio)
         listado.GenerarZonas()
         listado.alturayvolumen(limpio)
@@ -38,6 +38,15 @@ Friend Module Ayuda
 
     Friend Function RutaNueva(extension As String) As String
         Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & extension)
+    End Function
+
+    ''' <summary>
+    ''' A new file holding the example model with one piece of text replaced.
+    ''' </summary>
+    Friend Function Variante(texto As String, por As String) As String
+        Dim ruta As String = RutaNueva(".txt")
+        File.WriteAllText(ruta, File.ReadAllText(Modelo).Replace(texto, por))
+        Return ruta
     End Function
 
     Friend Sub Pulsar(boton As Control)

@@ -1,4 +1,6 @@
 Imports ConversorEP_CTE1.Geometria
+Imports System.IO
+Imports System.Xml.Linq
 Imports ConversorEP_CTE1.HeatTransfer
 
 Public Class ModeloTests
@@ -14,7 +16,19 @@ Public Class ModeloTests
         Assert.Equal({30.0, 90.0, 3.0, 20.0, 60.0, 3.0}, {salon.Area, salon.volumen, salon.altura, estudio.Area, estudio.volumen, estudio.altura})
         Assert.Equal({0.0, 1.5}, listado.listaplantas.Keys)
         Assert.Equal({3.0, 3.0}, listado.listaplantas.Values.Select(Function(p) p.Altura))
-        Assert.Equal({"Albacete", "adec"}, {listado.localidad, listado.zonaclim})
+        Assert.Equal({"Albacete", "adec", "peninsulares"}, {listado.localidad, listado.zonaclim, listado.ispeninsular})
+
+        ' The nearest reference point names the site; the islands are extrapeninsular.
+        listado.latitud = 28.46
+        listado.longitud = -16.25
+        listado.altitud = 36
+        listado.provincia()
+        Assert.Equal({"StaCruzTenerife", "extrapeninsulares"}, {listado.localidad, listado.ispeninsular})
+        listado.latitud = 36.84
+        listado.longitud = -2.46
+        listado.altitud = 21
+        listado.provincia()
+        Assert.Equal({"Almeria", "peninsulares"}, {listado.localidad, listado.ispeninsular})
 
         ' The zone's outline is its own list, shifted by the floor's origin.
         Assert.Equal(4, listado.Listaht("Z2_Suelo").Lista2D.Count)
@@ -28,6 +42,11 @@ Public Class ModeloTests
         Assert.False(listado.Listaht.ContainsKey("Z1_Muro_E"))
         Assert.Equal("'_Zona1", listado.Listaht("Z2_Muro_O").Adyacente)
         Assert.Equal("'_Zona2", listado.Listaht("Z2_Muro_O").Zona)
+
+        ' A boundary field after a space reads as the same boundary.
+        Dim ruta As String = Variante("Z1_Muro_S," & vbLf & "muro," & vbLf & "base_Muro_ext," & vbLf & "1," & vbLf, "Z1_Muro_S, muro, base_Muro_ext, 1, ")
+        Assert.Equal("exterior", Cargar(ruta).Listaht("Z1_Muro_S").Adyacente)
+        File.Delete(ruta)
     End Sub
 
     <Fact>
@@ -79,5 +98,23 @@ Public Class ModeloTests
         Assert.Equal("Muro exterior", listado.Listaht("Z1_Muro_S").Construccion)
         Assert.Contains("<vidrio id=""dow_construct_doble"">", texto)
         Assert.Equal("dow_construct_doble", listado.Listavent("V1").material)
+        ' The air material is a whole element, with no property tags left open.
+        Assert.Equal("0.18", Elemento(texto, "<material id=""camara_5cm"">", "</material>").Descendants("resistencia").Single().Attribute("valor").Value)
+
+        ' A name with an ampersand is escaped wherever it is written.
+        Dim ruta As String = Variante("!- Ladrillo perforado", "!- Ladrillo & mortero")
+        listado = Cargar(ruta)
+        texto = listado.cerramientosacadena(Limpiar.dejarmateriales(ruta))
+        File.Delete(ruta)
+        Assert.Equal("Ladrillo & mortero", Elemento(texto, "<material id=""Ladrillo &amp; mortero"">", "</material>").Attribute("id").Value)
+        Assert.Equal("Ladrillo & mortero", Elemento(texto, "<construccion id=""Muro exterior"">", "</construccion>").Descendants("material").First().Attribute("id").Value)
     End Sub
+
+    ''' <summary>
+    ''' The XML element that starts at inicio and ends at the first fin after it.
+    ''' </summary>
+    Private Shared Function Elemento(texto As String, inicio As String, fin As String) As XElement
+        Dim desde As Integer = texto.IndexOf(inicio)
+        Return XElement.Parse(texto.Substring(desde, texto.IndexOf(fin, desde) + fin.Length - desde))
+    End Function
 End Class

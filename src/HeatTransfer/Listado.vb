@@ -183,7 +183,7 @@ Public Class Listado
                         End If
                     End If
                 Else
-                    elemento.Adyacente = separador(5).ToLower
+                    elemento.Adyacente = separador(5).Trim.ToLower
                 End If
 
                 ' Field 10 is the vertex count, and coordinates start at field 11, three per
@@ -1070,11 +1070,11 @@ Public Class Listado
 
         Dim dist As Double
         Dim latprov() As Double = {38.95, 38.37, 36.84, 40.66, 38.88, 41.3, 43.3, 42.36, 39.47, 36.5, 39.95, 35.89, 38.99, 37.84, 40.07, 41.9, 37.19, 40.63, 37.26, 42.08, 37.78, 43.37, 27.93, 42.59, 41.63, 42.45, 43.25, 40.41, 36.67, 35.28, 37.79, 42.33, 43.35, 42.01, 39.55, 42.76, 42.43, 40.95, 43.31, 28.46, 43.46, 40.95, 37.37, 41.77, 40.82, 40.34, 39.88, 39.48, 41.64, 42.85, 41.5, 41.66}
-        Dim longe() As Double = {-1.85, -0.5, -23.8, -4.7, -6.81, 2.07, -2.93, -3.62, -6.33, -6.26, -0.07, -5.29, -3.92, -4.85, -2.14, 2.77, -3.78, -3.16, -6.95, -0.33, -3.79, -8.42, -15.38, -5.65, 0.6, -2.33, -7.48, -3.68, -4.49, -2.95, -0.8, -7.86, -5.87, -4.54, 2.62, -1.64, -8.65, -5.5, -2.05, -16.25, -3.82, -4.13, -5.9, -2.48, 0.49, -1.1, -4.05, -0.47, -4.77, -2.64, -5.91, -1.02}
+        Dim longe() As Double = {-1.85, -0.5, -2.38, -4.7, -6.81, 2.07, -2.93, -3.62, -6.33, -6.26, -0.07, -5.29, -3.92, -4.85, -2.14, 2.77, -3.78, -3.16, -6.95, -0.33, -3.79, -8.42, -15.38, -5.65, 0.6, -2.33, -7.48, -3.68, -4.49, -2.95, -0.8, -7.86, -5.87, -4.54, 2.62, -1.64, -8.65, -5.5, -2.05, -16.25, -3.82, -4.13, -5.9, -2.48, 0.49, -1.1, -4.05, -0.47, -4.77, -2.64, -5.91, -1.02}
         Dim alprov() As Double = {704, 82, 21, 1130, 192, 6, 34, 881, 405, 4, 35, 200, 629, 92, 956, 129, 570, 685, 26, 542, 510, 67, 24, 913, 202, 352, 43, 667, 7, 55, 3, 150, 339, 750, 6, 461, 19, 790, 259, 36, 65, 1005, 31, 1080, 50, 916, 516, 11, 735, 521, 667, 240}
         Dim proninsular() As String = {"adec", "adec", "adec", "cext", "adec", "cext", "cext", "cext", "cext", "cext", "adec", "cext", "adec", "adec", "cores", "cext", "adec", "cext", "adec", "cext", "adec", "cext", "adec", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "adec", "cext", "cext", "cext", "cext", "cext", "cext", "cext"}
 
-        Dim provincias() As String = {"Albacete", "Alicante", "Almeria", "Avila", "Badajoz", "Barcelona", "Burgos", "Caceres", "Cadiz", "Castellón", "CiudadReal", "Cordoba", "Cuenca", "Girona", "Granada", "Guadalajara", "Guipuzcoa", "Huelva", "Huesca", "Jaen", "[Leon", "Lerida", "LasPalmas", "LaRioja", "Lugo", "Madrid", "Malaga", "Murcia", "Navarra", "Ourense", "Asturias", "Palencia", "PaisVasco", "Pontevedra", "Salamanca", "StaCruzTenerife", "Cantabria", "Segovia", "Sevilla", "Soria", "Tarragona", "Teruel", "Toledo", "Valencia", "Valladolid", "Zamora", "Zaragoza", "Huelva"}
+        Dim provincias() As String = {"Albacete", "Alicante", "Almeria", "Avila", "Badajoz", "Barcelona", "Vizcaya", "Burgos", "Caceres", "Cadiz", "Castellón", "Ceuta", "CiudadReal", "Cordoba", "Cuenca", "Girona", "Granada", "Guadalajara", "Huelva", "Huesca", "Jaen", "LaCoruna", "LasPalmas", "Leon", "Lerida", "LaRioja", "Lugo", "Madrid", "Malaga", "Melilla", "Murcia", "Ourense", "Asturias", "Palencia", "Baleares", "Navarra", "Pontevedra", "Salamanca", "Guipuzcoa", "StaCruzTenerife", "Cantabria", "Segovia", "Sevilla", "Soria", "Tarragona", "Teruel", "Toledo", "Valencia", "Valladolid", "PaisVasco", "Zamora", "Zaragoza"}
         Dim h As Integer
         Dim distprov As Double = 1000000
         Dim pr As Integer = 0
@@ -1104,9 +1104,9 @@ Public Class Listado
 
         Select Case pr
             Case 22, 34, 39
-                ispeninsular = "peninsulares"
-            Case Else
                 ispeninsular = "extrapeninsulares"
+            Case Else
+                ispeninsular = "peninsulares"
         End Select
 
     End Sub

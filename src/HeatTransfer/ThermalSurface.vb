@@ -135,7 +135,6 @@ Public Class ThermalSurface
             Else
                 Text = Text & azimuth.ToString(CultureInfo.InvariantCulture).PadRight(7, " "c) & "," & tilt.ToString(CultureInfo.InvariantCulture).PadRight(7, " "c) & ","
                 Text = Text & origen3D.Xstr.PadRight(7, " "c) & "," & origen3D.Ystr.PadRight(7, " "c) & "," & Zmax.ToString(CultureInfo.InvariantCulture).PadRight(7, " "c) & ","
-                Text = Text & "0," & Nombre & ","
             End If
         Else
             Text = Text & azimuth.ToString(CultureInfo.InvariantCulture).PadRight(7, " "c) & "," & tilt.ToString(CultureInfo.InvariantCulture).PadRight(7, " "c) & ","

@@ -15,7 +15,7 @@ Namespace HeatTransfer
             For Each v As Geometria.Vertex3D In Me.lista
                 cadena = cadena & vbTab & "  " & Me.Nombre & vbTab & "Vertice " & i.ToString & vbTab & vbCrLf
                 cadena = cadena & vbTab & "  \" & i.ToString & vbTab & "Coordenadas" & vbCrLf
-                cadena = cadena & vbTab & "  " & "\X=" & v.Xstr & vbTab & "Y=" & v.Ystr & vbTab & "\Z" & v.Zstr & vbCrLf
+                cadena = cadena & vbTab & "  " & "\X=" & v.Xstr & vbTab & "Y=" & v.Ystr & vbTab & "\Z=" & v.Zstr & vbCrLf
                 i += 1
             Next
             cadena = cadena & ";" & vbCrLf
