@@ -520,6 +520,8 @@ Public Class Form1
 
         Dim attr As Integer = 3
 
+        ' With every zone deselected there is no zone to show.
+        If lstzonas.SelectedIndex = -1 Then Exit Sub
         actualizando_zonas = False
         ' Setting the selection fires lstoperacional_SelectedIndexChanged, and with
         ' actualizando_zonas False that handler does not write back. The fields show one zone, but
@@ -609,6 +611,7 @@ Public Class Form1
                                     New RectangleF(e.Bounds.X, e.Bounds.Y, _
                                                     e.Bounds.Width, e.Bounds.Height))
         e.DrawFocusRectangle()
+        If fuente IsNot e.Font Then fuente.Dispose()
     End Sub
 
     Private Sub lstoperacional_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstoperacional.SelectedIndexChanged
@@ -1027,8 +1030,8 @@ Public Class Form1
         Dim i As Integer
 
         'recorrer
-        For i = 0 To _listing.listaZonas.Count - 1
-            ' One line per zone:
+        For i = 0 To lista_Zonas.Count - 1
+            ' One line per listed zone:
             ' key;intensidad;higro;renh;retranqueo;VeeiObj;VeeiRef;Power;pilares, with '.' as the
             ' decimal mark. For example, "zonaA;5;3;0.5;1.5;2.2;3.5;10;4". LeerCaracterizacion
             ' reads the fields by these positions, so the order must stay the same in both.
@@ -1113,6 +1116,8 @@ Public Class Form1
 
                 Catch ex As Exception
 
+                Finally
+                    If txtReader IsNot Nothing Then txtReader.Close()
                 End Try
 
             End If

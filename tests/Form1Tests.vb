@@ -56,6 +56,10 @@ Public Class Form1Tests
             Next
             form.rdHigro3.Checked = True
             Assert.Equal({3, 3}, {salon.higro, estudio.higro})
+
+            ' With every zone deselected the fields keep what they show.
+            form.lstzonas.ClearSelected()
+            Assert.Equal("6", form.txtPilares.Text)
         End Using
     End Sub
 
@@ -94,6 +98,11 @@ Public Class Form1Tests
             form.lstoperacional.SelectedIndex = 1
             Assert.Equal("Residencial", form.tsstipo.Text)
             Assert.False(form.grpIluminacion.Enabled)
+
+            ' With no zone on a Terciario row, more than two storeys make the building Terciario.
+            form._listing.listaplantas.Add(6, New planta(6, 2, 3))
+            form.lstoperacional.SelectedIndex = 30
+            Assert.Equal("Terciario", form.tsstipo.Text)
         End Using
     End Sub
 
@@ -173,6 +182,16 @@ Public Class Form1Tests
             Assert.Equal(3, form._listing.listaZonas("'_Zona2").higro)
             Assert.Equal("Terciario", form.tsstipo.Text)
         End Using
+
+        File.Delete(ruta)
+
+        ' In free mode no zone is listed, and the saved file holds no line.
+        Using form As Form1 = Abrir(False)
+            Using New Respuesta(ruta)
+                Pulsar(form.Button4)
+            End Using
+        End Using
+        Assert.Empty(File.ReadAllLines(ruta))
         File.Delete(ruta)
     End Sub
 
