@@ -50,7 +50,7 @@ Public Class Limpiar
             i = cadena.IndexOf("!")
             If i > 1 Then
                 If cadena.ToLower.StartsWith("!- ") AndAlso anterior = "" Then
-                    writer.WriteLine(cadena.Substring(i, cadena.IndexOf(New String("!- ".ToCharArray)) - i) & "---------------------------------------")
+                    writer.WriteLine(cadena.Substring(i, cadena.IndexOf("!- ") - i) & "---------------------------------------")
                 End If
                 cadena = cadena.Remove(i)
             End If

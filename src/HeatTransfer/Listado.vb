@@ -492,9 +492,8 @@ Public Class Listado
         Dim contctefach As Integer 'muro
         Dim contcteventana As Integer 'hueco
         Dim contctemedianero As Integer 'cerramiento adyacente a zonas contiguas
-        Dim contctecalefaccion As Integer ' suelo radiante
+        Dim contcteerror As Integer
         Dim contctemuro As Integer
-        Dim cadxx As String
         Dim ncerr As Integer
         For Each P In listaplantas
             ' The storey counter runs across the whole building while the zone counter restarts
@@ -511,7 +510,7 @@ Public Class Listado
                     contctefach = 1
                     contcteventana = 1
                     contctemedianero = 1
-                    contctecalefaccion = 1
+                    contcteerror = 1
                     contctemuro = 1
                     'nombre de zona
                     Dim nombrezonaguardo As String
@@ -537,10 +536,9 @@ Public Class Listado
                             ce.Value.Nombre = Z.Value.Nombre
                             ncerr = 0
                             'novedad CTE  13/5/12 Identificacion de componentes
-                            cadxx = ce.Value.Adyacente
                             ' Select Case on strings is case sensitive. tipo and the adjacency
                             ' were lowercased when read, so the lowercase labels match.
-                            Select Case cadxx
+                            Select Case ce.Value.Adyacente
                                 Case "exterior", "sue"
                                     If ce.Value.tipo = "suelo" Then
                                         'buscar si es subsuelo o suelo
@@ -567,8 +565,8 @@ Public Class Listado
                                     ce.Value.Nombre = ce.Value.Nombre & "med" & contctemedianero.ToString("0")
                                     contctemedianero = contctemedianero + 1
                                 Case Else
-                                    ce.Value.Nombre = ce.Value.Nombre & "err" & contctecalefaccion.ToString("0")
-                                    contctecalefaccion = contctecalefaccion + 1
+                                    ce.Value.Nombre = ce.Value.Nombre & "err" & contcteerror.ToString("0")
+                                    contcteerror = contcteerror + 1
                             End Select
                             'se guarda el nombre de bloque para el str
                             ce.Value.ZonaCTE = nombrezonaguardo
@@ -632,7 +630,7 @@ Public Class Listado
         Dim i As Integer
         Dim zon As KeyValuePair(Of String, Zone)
         Dim plante As KeyValuePair(Of Double, planta)
-        Dim plantill As KeyValuePair(Of String, Zone)
+        Dim zonaexistente As KeyValuePair(Of String, Zone)
         While (st.Peek <> -1)
 
             linea0 = st.ReadLine.Trim
@@ -671,8 +669,8 @@ Public Class Listado
                 ' A zone whose name already contains this one gets a "k%" prefix added. The check
                 ' continues with the updated name for the remaining zones and includes the zone
                 ' being updated.
-                For Each plantill In listaZonas
-                    If plantill.Value.ZoneName.Contains(nomzona) Then
+                For Each zonaexistente In listaZonas
+                    If zonaexistente.Value.ZoneName.Contains(nomzona) Then
                         nomzona = "k%" + nomzona
                     End If
                 Next
@@ -712,7 +710,7 @@ Public Class Listado
         Dim anyadido As Boolean
         Dim separador() As String
         Dim ancho As Integer
-        Dim resultado As Object
+        Dim resultado As String
         Dim listanombres As New List(Of String)
         listanombres.Add("nombre")
 
@@ -725,10 +723,10 @@ Public Class Listado
 
         Dim r As New Text.RegularExpressions.Regex(delm)
         Dim st As IO.TextReader = New IO.StringReader(strfichero)
-        Dim linea As Object
-        Dim linea0 As Object
+        Dim linea As String
+        Dim linea0 As String
 
-        Dim lineanom As Object
+        Dim lineanom As String
 
         linea0 = st.ReadLine.Trim
         Do While st.Peek <> -1
@@ -1070,9 +1068,9 @@ Public Class Listado
 
         Dim dist As Double
         Dim latprov() As Double = {38.95, 38.37, 36.84, 40.66, 38.88, 41.3, 43.3, 42.36, 39.47, 36.5, 39.95, 35.89, 38.99, 37.84, 40.07, 41.9, 37.19, 40.63, 37.26, 42.08, 37.78, 43.37, 27.93, 42.59, 41.63, 42.45, 43.25, 40.41, 36.67, 35.28, 37.79, 42.33, 43.35, 42.01, 39.55, 42.76, 42.43, 40.95, 43.31, 28.46, 43.46, 40.95, 37.37, 41.77, 40.82, 40.34, 39.88, 39.48, 41.64, 42.85, 41.5, 41.66}
-        Dim longe() As Double = {-1.85, -0.5, -2.38, -4.7, -6.81, 2.07, -2.93, -3.62, -6.33, -6.26, -0.07, -5.29, -3.92, -4.85, -2.14, 2.77, -3.78, -3.16, -6.95, -0.33, -3.79, -8.42, -15.38, -5.65, 0.6, -2.33, -7.48, -3.68, -4.49, -2.95, -0.8, -7.86, -5.87, -4.54, 2.62, -1.64, -8.65, -5.5, -2.05, -16.25, -3.82, -4.13, -5.9, -2.48, 0.49, -1.1, -4.05, -0.47, -4.77, -2.64, -5.91, -1.02}
+        Dim longprov() As Double = {-1.85, -0.5, -2.38, -4.7, -6.81, 2.07, -2.93, -3.62, -6.33, -6.26, -0.07, -5.29, -3.92, -4.85, -2.14, 2.77, -3.78, -3.16, -6.95, -0.33, -3.79, -8.42, -15.38, -5.65, 0.6, -2.33, -7.48, -3.68, -4.49, -2.95, -0.8, -7.86, -5.87, -4.54, 2.62, -1.64, -8.65, -5.5, -2.05, -16.25, -3.82, -4.13, -5.9, -2.48, 0.49, -1.1, -4.05, -0.47, -4.77, -2.64, -5.91, -1.02}
         Dim alprov() As Double = {704, 82, 21, 1130, 192, 6, 34, 881, 405, 4, 35, 200, 629, 92, 956, 129, 570, 685, 26, 542, 510, 67, 24, 913, 202, 352, 43, 667, 7, 55, 3, 150, 339, 750, 6, 461, 19, 790, 259, 36, 65, 1005, 31, 1080, 50, 916, 516, 11, 735, 521, 667, 240}
-        Dim proninsular() As String = {"adec", "adec", "adec", "cext", "adec", "cext", "cext", "cext", "cext", "cext", "adec", "cext", "adec", "adec", "cores", "cext", "adec", "cext", "adec", "cext", "adec", "cext", "adec", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "adec", "cext", "cext", "cext", "cext", "cext", "cext", "cext"}
+        Dim zonaclimprov() As String = {"adec", "adec", "adec", "cext", "adec", "cext", "cext", "cext", "cext", "cext", "adec", "cext", "adec", "adec", "cores", "cext", "adec", "cext", "adec", "cext", "adec", "cext", "adec", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "cext", "adec", "cext", "cext", "cext", "cext", "cext", "cext", "cext"}
 
         Dim provincias() As String = {"Albacete", "Alicante", "Almeria", "Avila", "Badajoz", "Barcelona", "Vizcaya", "Burgos", "Caceres", "Cadiz", "Castellón", "Ceuta", "CiudadReal", "Cordoba", "Cuenca", "Girona", "Granada", "Guadalajara", "Huelva", "Huesca", "Jaen", "LaCoruna", "LasPalmas", "Leon", "Lerida", "LaRioja", "Lugo", "Madrid", "Malaga", "Melilla", "Murcia", "Ourense", "Asturias", "Palencia", "Baleares", "Navarra", "Pontevedra", "Salamanca", "Guipuzcoa", "StaCruzTenerife", "Cantabria", "Segovia", "Sevilla", "Soria", "Tarragona", "Teruel", "Toledo", "Valencia", "Valladolid", "PaisVasco", "Zamora", "Zaragoza"}
         Dim h As Integer
@@ -1080,7 +1078,7 @@ Public Class Listado
         Dim pr As Integer = 0
         For h = 0 To provincias.Length - 1
 
-            dist = Calculardistanciaorig(latitud, latprov(h), longitud, longe(h))
+            dist = Calculardistanciaorig(latitud, latprov(h), longitud, longprov(h))
 
             ' The comparison is strict, so on equal distances the earlier index is kept.
             If dist < distprov Then
@@ -1094,11 +1092,11 @@ Public Class Listado
         ' reference one. Example: reference 500 m and site 750 m gives 250 ≥ 200, so the computed
         ' branch runs. The climate zone is the same in both branches.
         If altitud - alprov(pr) >= 200 OrElse distprov > 50 Then
-            localidad = "Calculado" + buscalocalidad(pr, proninsular(pr))
-            zonaclim = proninsular(pr)
+            localidad = "Calculado" + buscalocalidad(pr, zonaclimprov(pr))
+            zonaclim = zonaclimprov(pr)
         Else
             altitud = alprov(pr)
-            zonaclim = proninsular(pr)
+            zonaclim = zonaclimprov(pr)
             localidad = provincias(pr)
         End If
 
@@ -1187,8 +1185,7 @@ Public Class Listado
 
         a = Math.Sin(dlat / 2) * Math.Sin(dlat / 2) + Math.Cos(la1 * Math.PI / 180) * Math.Cos(la2 * Math.PI / 180) * Math.Sin(dlon / 2) * Math.Sin(dlon / 2)
         c = 2 * Math.Atan2(Math.Sqrt(a), Math.Sqrt(1 - a))
-        Calculardistanciaorig = R * c
-        Return Calculardistanciaorig
+        Return R * c
 
     End Function
 
