@@ -101,27 +101,23 @@ Namespace HeatTransfer
         Public Overrides Function ToString() As String
             Dim cadena As String
             Dim iluminanciastr As String
+            Dim multiplicadorstr As String
             Dim renhstr As String
-            Dim pilaresstr As String
             Dim higrostr As String
-            Dim divisionstr As String
+            Dim pilaresstr As String
             Dim flexibletxt As String
             Dim solartxt As String
             Dim iluminanciaiicstr As String
-            Dim iluminanciaIICtxt As String
 
             iluminanciastr = Iluminancia(intensidad)
             iluminanciaiicstr = IluminanciaIIC(intensidad)
-            iluminanciaIICtxt = IluminanciaIIC(intensidad)
-            ' renhstr holds multiplicador, divisionstr holds pilares and pilaresstr holds renh.
-            ' The output order below follows these assignments, not the names.
-            renhstr = multiplicador.ToString
+            multiplicadorstr = multiplicador.ToString
             flexibletxt = ""
-            divisionstr = pilares.ToString
+            pilaresstr = pilares.ToString
             ' Formatted in the current culture, then a comma decimal separator becomes a point, so
             ' 0.5 gives "0.50" under a comma locale. F2 adds no group separators, so only the
             ' decimal comma is replaced.
-            pilaresstr = renh.ToString("F2").Replace(",", ".")
+            renhstr = renh.ToString("F2").Replace(",", ".")
             solartxt = ""
             higrostr = higro.ToString
             cadena = "!-" & Me.Nombre & vbCrLf
@@ -135,10 +131,10 @@ Namespace HeatTransfer
             cadena = cadena & "    About," & vbCrLf &
                 "      " & iluminanciastr & "," & vbCrLf &
                 "      " & iluminanciaiicstr & "," & vbCrLf &
-                "      " & iluminanciaIICtxt & "," & vbCrLf &
-                "      " & renhstr & "," & vbCrLf &
+                "      " & iluminanciaiicstr & "," & vbCrLf &
+                "      " & multiplicadorstr & "," & vbCrLf &
                 "      " & flexibletxt & "," & vbCrLf &
-                "      " & divisionstr & ";" & vbCrLf
+                "      " & pilaresstr & ";" & vbCrLf
             ' Rounded to two places and written with the invariant culture, so the separator is
             ' always ".". For example, 25.678 gives "25.68".
             cadena = cadena & "    Area," & vbCrLf & "      " & Math.Round(Me.Area, 2).ToString(Globalization.CultureInfo.InvariantCulture) & "," & vbCrLf &
@@ -150,8 +146,7 @@ Namespace HeatTransfer
                 vbTab & "VeeiRef," & vbCrLf & vbTab & "  " & Me.VeeiRef.ToString("F2", Globalization.CultureInfo.InvariantCulture) & ";" & vbCrLf & vbCrLf
 
             If iluminanciastr <> "estanqueidad" & vbTab & "estanqueidad" Then
-                ' pilaresstr here carries renh.
-                cadena = cadena & "ZoneProperty:UserViewFactors: BySurfaceName," & vbCrLf & vbTab & "Iluminancia," & vbCrLf & vbTab & "  " & pilaresstr & vbCrLf
+                cadena = cadena & "ZoneProperty:UserViewFactors: BySurfaceName," & vbCrLf & vbTab & "Iluminancia," & vbCrLf & vbTab & "  " & renhstr & vbCrLf
             End If
             cadena = cadena & "    " & ";" & vbCrLf & vbCrLf
 
