@@ -84,7 +84,6 @@ Public Class Form1
         Else
             Me.Close()
         End If
-        Me.Text = Me.Text
 
         If Conop Then
             LinkLabel1.Text = "Help Bulleted list (Word 2010) - 3"
@@ -214,9 +213,7 @@ Public Class Form1
         ' Without Conop, every load uses a different random scale between 1.5 and 2.5, rounded to
         ' 3 decimals (1.5 + 0.72341 gives 2.223). With Conop the scale is exactly 1.
         If Not Conop Then
-            Dim diferentetemp As Double
-            diferentetemp = 1.5 + (1.0 * semilla.NextDouble)
-            GlobalValues.DefaultValues.DefaultScale = Math.Round(diferentetemp, 3)
+            GlobalValues.DefaultValues.DefaultScale = Math.Round(1.5 + semilla.NextDouble, 3)
         Else
             GlobalValues.DefaultValues.DefaultScale = 1
         End If
@@ -260,14 +257,7 @@ Public Class Form1
 & "Y CARGAS TÉRMICAS A PARTIR DE EnergyPlus" & vbNewLine
 
         For i = 0 To palabras_clave.Length - 1
-            plantilla = plantilla & "" & palabras_clave(i) & ""
-            plantilla &= ""
-            plantilla &= ""
-            plantilla &= ""
-            plantilla &= ""
-            plantilla &= ""
-            plantilla &= ""
-            plantilla &= ""
+            plantilla &= palabras_clave(i)
         Next
 
         '  objeto cerramiento
@@ -276,23 +266,6 @@ Public Class Form1
         plantilla &= "Cte3, A.Efic._Vn3, Composición_hoja2, Cte4, A.Efic._Vn4, Composición_Cond_aire, "
         plantilla &= "Cte5, A.Efic._Vn5, Composición_hoja3, Cte6, A.Efic._Vn6, Cte7, A.Efic._Vn7, "
         plantilla &= "Decripción_A.Efic._Vn7, Cte8, A.Efic._Vn8, Descripción_A.Efic._Vn8, Cte9" & vbNewLine
-        plantilla &= ""
-        plantilla &= ""
-        plantilla &= ""
-        plantilla &= ""
-        plantilla &= ""
-        plantilla &= ""
-        plantilla &= ""
-        plantilla &= ""
-        plantilla &= ""
-        plantilla &= ""
-        plantilla &= ""
-        plantilla &= ""
-        plantilla &= ""
-        plantilla &= ""
-        plantilla &= ""
-        plantilla &= ""
-        plantilla &= ""
 
         ' The average renewal rate depends on the building type shown in tsstipo, so that label
         ' must already be set.
@@ -380,34 +353,34 @@ Public Class Form1
 
         '*---------------------------------------
 
-        Dim ruta1 As String
+        Dim linea As String
 
         Dim txtReader As New StringReader(My.Resources.plantilla)
         Dim sWriter As TextWriter = New StringWriter
 
         Do While txtReader.Peek <> -1
-            ruta1 = txtReader.ReadLine()
+            linea = txtReader.ReadLine()
 
-            If ruta1.StartsWith("C.1.1 D.L. CENS") Then
+            If linea.StartsWith("C.1.1 D.L. CENS") Then
                 sWriter.Write("C.1.1 D.L. CENS        en" + " " + _listing.localidad + vbTab + vbCrLf)
 
-            ElseIf ruta1.StartsWith("Almacen") Then
+            ElseIf linea.StartsWith("Almacen") Then
                 sWriter.Write(Ventana)
 
-            ElseIf ruta1.StartsWith("Envolvente final") Then
+            ElseIf linea.StartsWith("Envolvente final") Then
                 sWriter.Write(Envolvente)
 
-            ElseIf ruta1.StartsWith("Cerramientos con ZON") Then
+            ElseIf linea.StartsWith("Cerramientos con ZON") Then
                 sWriter.Write(Poligonos)
 
-            ElseIf ruta1.StartsWith("Ventanas") Then
+            ElseIf linea.StartsWith("Ventanas") Then
                 sWriter.Write(EnvolventeAdyacentes)
 
-            ElseIf ruta1.StartsWith("Salida de la caracterización") Then
+            ElseIf linea.StartsWith("Salida de la caracterización") Then
                 sWriter.Write(salidaCaracterizacion())
 
             Else
-                sWriter.WriteLine(ruta1)
+                sWriter.WriteLine(linea)
             End If
         Loop
 
@@ -484,8 +457,6 @@ Public Class Form1
     End Sub
 
     Private Sub refrescoIntensidad()
-        Static txt As String = "Selecciona zona"
-
 
         If Conop = False Then Exit Sub
 
@@ -743,7 +714,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub setupHiggro(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdHigro5.CheckedChanged, rdHigro5.CheckedChanged, rdHigro3.CheckedChanged
+    Private Sub setupHigro(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdHigro5.CheckedChanged, rdHigro5.CheckedChanged, rdHigro3.CheckedChanged
         Dim attr As Integer = 3
         Dim i As Integer
 
@@ -763,39 +734,21 @@ Public Class Form1
     End Sub
 
     Private Function salidaCaracterizacion() As String
-        Dim linea2 As String
-        Dim linea1 As String
         Dim salida As String
 
         salida = ""
-        linea1 = ""
-        linea2 = ""
-        If tsstipo.Text = "" Then
-            linea1 = ""
-            linea2 = ""
-        End If
         ' Numbers use the invariant culture, so the output always uses '.' as decimal mark
         ' whatever the user's locale.
-        salida = salida & "" & _listing.latitud.ToString(System.Globalization.CultureInfo.InvariantCulture) & ""
-        salida = salida & "" & _listing.altitud.ToString(System.Globalization.CultureInfo.InvariantCulture) & ""
-        salida = salida & "" & _listing.ispeninsular & ""
-        salida = salida & "" & _listing.norte.ToString(System.Globalization.CultureInfo.InvariantCulture) & ""
-        salida = salida & "" & _listing.localidad & ""
-        salida = salida & "" & _listing.zonaclim & ""
-        salida = salida & "" & _listing.norte.ToString(System.Globalization.CultureInfo.InvariantCulture) & ""
+        salida &= _listing.latitud.ToString(System.Globalization.CultureInfo.InvariantCulture)
+        salida &= _listing.altitud.ToString(System.Globalization.CultureInfo.InvariantCulture)
+        salida &= _listing.ispeninsular
+        salida &= _listing.norte.ToString(System.Globalization.CultureInfo.InvariantCulture)
+        salida &= _listing.localidad
+        salida &= _listing.zonaclim
+        salida &= _listing.norte.ToString(System.Globalization.CultureInfo.InvariantCulture)
 
-        salida &= ""
-        salida &= ""
-        salida &= ""
-        salida &= ""
-        salida = salida & "" & linea1 & ""
-        salida = salida & "" & linea2 & ""
-        salida &= ""
-        salida = salida & "" & tsstipo.Text & ""
-        salida = salida & "" & _listing.renmedia.ToString("", System.Globalization.CultureInfo.InvariantCulture) & ""
-        salida &= ""
-        salida &= ""
-        salida &= ""
+        salida &= tsstipo.Text
+        salida &= _listing.renmedia.ToString("", System.Globalization.CultureInfo.InvariantCulture)
         Return salida
 
     End Function
@@ -836,7 +789,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub txtRenh_KeyPress_1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtRenh.KeyPress
+    Private Sub txtRenh_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtRenh.KeyPress
 
         If e.KeyChar = Convert.ToChar(Keys.Return) Then
             e.Handled = True
@@ -1036,14 +989,14 @@ Public Class Form1
             ' decimal mark. For example, "zonaA;5;3;0.5;1.5;2.2;3.5;10;4". LeerCaracterizacion
             ' reads the fields by these positions, so the order must stay the same in both.
             txtWriter.WriteLine(lista_Zonas(i) & ";" &
-                                     CStr(CInt((_listing.listaZonas(lista_Zonas(i)).intensidad))) & ";" &
-                                     CStr(_listing.listaZonas(lista_Zonas(i)).higro) & ";" &
-                                     CStr(_listing.listaZonas(lista_Zonas(i)).renh.ToString(System.Globalization.CultureInfo.InvariantCulture.NumberFormat)) & ";" &
-                                     CStr(_listing.listaZonas(lista_Zonas(i)).retranqueo.ToString(System.Globalization.CultureInfo.InvariantCulture.NumberFormat)) & ";" &
-                                     CStr(_listing.listaZonas(lista_Zonas(i)).VeeiObj.ToString(System.Globalization.CultureInfo.InvariantCulture.NumberFormat)) & ";" &
-                                     CStr(_listing.listaZonas(lista_Zonas(i)).VeeiRef.ToString(System.Globalization.CultureInfo.InvariantCulture.NumberFormat)) & ";" &
-                                     CStr(_listing.listaZonas(lista_Zonas(i)).Power.ToString(System.Globalization.CultureInfo.InvariantCulture.NumberFormat)) & ";" &
-                                     CStr(_listing.listaZonas(lista_Zonas(i)).pilares))
+                                     CInt(_listing.listaZonas(lista_Zonas(i)).intensidad) & ";" &
+                                     _listing.listaZonas(lista_Zonas(i)).higro & ";" &
+                                     _listing.listaZonas(lista_Zonas(i)).renh.ToString(System.Globalization.CultureInfo.InvariantCulture.NumberFormat) & ";" &
+                                     _listing.listaZonas(lista_Zonas(i)).retranqueo.ToString(System.Globalization.CultureInfo.InvariantCulture.NumberFormat) & ";" &
+                                     _listing.listaZonas(lista_Zonas(i)).VeeiObj.ToString(System.Globalization.CultureInfo.InvariantCulture.NumberFormat) & ";" &
+                                     _listing.listaZonas(lista_Zonas(i)).VeeiRef.ToString(System.Globalization.CultureInfo.InvariantCulture.NumberFormat) & ";" &
+                                     _listing.listaZonas(lista_Zonas(i)).Power.ToString(System.Globalization.CultureInfo.InvariantCulture.NumberFormat) & ";" &
+                                     _listing.listaZonas(lista_Zonas(i)).pilares)
 
 
         Next
@@ -1078,7 +1031,7 @@ Public Class Form1
                 archivo_cons = openFileDialog1.FileName
 
                 'leemos el contenido
-                Dim txtReader As TextReader
+                Dim txtReader As TextReader = Nothing
                 Dim sLine As String
                 Dim DatosCaracterizacion() As String
 
@@ -1093,7 +1046,7 @@ Public Class Form1
 
                         sLine = txtReader.ReadLine()
 
-                        DatosCaracterizacion = sLine.Split(CChar(";"))
+                        DatosCaracterizacion = sLine.Split(";"c)
 
                         'buscamos la zona
                         If _listing.listaZonas.ContainsKey(DatosCaracterizacion(0)) Then
