@@ -116,7 +116,6 @@ Public Class ThermalSurface
         ElseIf Adyacente = "ADIABATICO" Then 'para los interiores
             Text = "INTERNALMASS," & Nombre & ","
         ElseIf Adyacente = ZonaCTE Then ' zona del cte distinta 
-            Nombrecerramiento = "OPAQUE"
             Text = "SHADING:ZONE:DETAILED," & Nombre & "," & Nombrecerramiento & "," & "SOMBRA" & ","
         Else 'caso de otra zona de edificio puede ser cv, su o fach
             Text = "SHADINGPROPERTY:REFLECTANCE," & Nombre & "," & Nombrecerramiento & "," & Adyacente & ","
